@@ -601,11 +601,11 @@ Public Property VoteCount() As Integer
 
                     ritem = New System.Web.UI.WebControls.RadioButton
 
-                    ' The first answer starts checked and hid starts at 1, so a vote posted
-                    ' without any click still carries a value.
+                    ' The first answer starts checked and hid starts at its answer id, so a vote
+                    ' posted without any click goes to the answer shown checked.
                     If i = 1 Then
                         ritem.Checked = True
-                        hid.Value = 1
+                        hid.Value = pc.AnswerId
                     End If
 
                     ' The radio button's ID is the answer id.
