@@ -219,7 +219,7 @@ Public Property VoteCount() As Integer
             ViewState("VoteCount") = Value
         End Set
     End Property
-    <Bindable(True), Category("Data"), DefaultValue(True), Localizable(True)> _
+    <Bindable(True), Category("Data"), DefaultValue(False), Localizable(True)> _
     Public Property CanVote() As Boolean
         Get
             ' The stored Boolean is read back through its string form. An unset value reads as
@@ -424,8 +424,8 @@ Public Property VoteCount() As Integer
 
                     If ShowPercentage Then
                         ' The "%" format multiplies by 100. For example, 3 of 8 votes shows as
-                        ' "37.5 %".
-                        ntd.Controls.Add(New LiteralControl(String.Format("{0:#0.0 %}", pc.AnswerCount / VoteCount)))
+                        ' "37.5 %". Without any votes each answer shows "0.0 %".
+                        ntd.Controls.Add(New LiteralControl(String.Format("{0:#0.0 %}", If(VoteCount = 0, 0, pc.AnswerCount / VoteCount))))
                     Else
                         ntd.Controls.Add(New LiteralControl(pc.AnswerCount.ToString))
                     End If
