@@ -67,12 +67,7 @@ Public Class PollControl
     Public ReadOnly Property PollAnswer() As PollAnswers
         Get
             ' This returns Nothing until AddPollAnswer has stored at least one answer.
-            Dim o As PollAnswers = CType(Me.ViewState("PollAnswers"), PollAnswers)
-            If o Is Nothing Then
-                Return Nothing
-            Else
-                Return o
-            End If
+            Return CType(Me.ViewState("PollAnswers"), PollAnswers)
         End Get
     End Property
 
@@ -97,8 +92,7 @@ Public Class PollControl
     Public Property PollId() As Integer
         Get
             ' An unset PollId reads as 0.
-            Dim o As Integer = CType(ViewState("PollId"), Integer)
-            Return o
+            Return CType(ViewState("PollId"), Integer)
         End Get
         Set(ByVal Value As Integer)
             ViewState("PollId") = Value
@@ -186,9 +180,7 @@ Public Class PollControl
     <Bindable(True), Category("Data"), DefaultValue(0), Localizable(True)> _
     Public Property MemberCount() As Integer
         Get
-            Dim o As Integer = CType(ViewState("MemberCount"), Integer)
-
-            Return o
+            Return CType(ViewState("MemberCount"), Integer)
 
         End Get
         Set(ByVal Value As Integer)
@@ -198,9 +190,7 @@ Public Class PollControl
     <Bindable(True), Category("Data"), DefaultValue(1), Localizable(True)> _
     Public Property AnswerCount() As Integer
         Get
-            Dim o As Integer = CType(ViewState("AnswerCount"), Integer)
-
-            Return o
+            Return CType(ViewState("AnswerCount"), Integer)
 
         End Get
         Set(ByVal Value As Integer)
@@ -210,9 +200,7 @@ Public Class PollControl
     <Bindable(True), Category("Data"), DefaultValue(0), Localizable(True)> _
 Public Property VoteCount() As Integer
         Get
-            Dim o As Integer = CType(ViewState("VoteCount"), Integer)
-
-            Return o
+            Return CType(ViewState("VoteCount"), Integer)
 
         End Get
         Set(ByVal Value As Integer)
@@ -336,7 +324,7 @@ Public Property VoteCount() As Integer
             td.Controls.Add(MakeQuestionTable())
         Catch ex As Exception
 
-            td.Controls.Add(New LiteralControl(ex.Message.ToString))
+            td.Controls.Add(New LiteralControl(ex.Message))
         End Try
 
         tr.Cells.Add(td)
@@ -567,7 +555,7 @@ Public Property VoteCount() As Integer
             td.Controls.Add(MakeQuestionTable())
         Catch ex As Exception
 
-            td.Controls.Add(New LiteralControl(ex.Message.ToString))
+            td.Controls.Add(New LiteralControl(ex.Message))
         End Try
 
         tr.Cells.Add(td)
