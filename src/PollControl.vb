@@ -392,16 +392,16 @@ Public Property VoteCount() As Integer
 
                     End If
 
-                    Dim rb1 As New System.Web.UI.WebControls.TableRow
-                    Dim rb2 As New System.Web.UI.WebControls.TableCell
-                    rb1.Height = System.Web.UI.WebControls.Unit.Pixel(20)
+                    Dim barRow As New System.Web.UI.WebControls.TableRow
+                    Dim barCell As New System.Web.UI.WebControls.TableCell
+                    barRow.Height = System.Web.UI.WebControls.Unit.Pixel(20)
                     ' The non-breaking space gives the cell content so the 20-pixel bar row is
                     ' rendered.
-                    rb2.Controls.Add(New LiteralControl("&nbsp"))
+                    barCell.Controls.Add(New LiteralControl("&nbsp"))
 
-                    rb1.Cells.Add(rb2)
+                    barRow.Cells.Add(barCell)
 
-                    barTable.Rows.Add(rb1)
+                    barTable.Rows.Add(barRow)
 
                     ntd.Controls.Add(barTable)
 
