@@ -1,7 +1,8 @@
 ''' <summary>
-''' The jobs, through the example page served in Mono's ASP.NET. Each test uses members of its own.
+''' The voting view, casting a vote and the results view, through the example page served in
+''' Mono's ASP.NET. Each test uses members of its own.
 ''' </summary>
-Public Class PollJobsTests
+Public Class PollPageTests
     Implements IClassFixture(Of ExampleServer)
 
     Private ReadOnly Server As ExampleServer
